@@ -82,8 +82,8 @@ Module Common
 
 
         AppPath = System.AppDomain.CurrentDomain.SetupInformation.ApplicationBase
-        ' AppPath always ends with "\" so that file names can be appended directly.
-        If AppPath.EndsWith("\") <> True Then
+        ' AppPath always ends with a separator so that file names can be appended directly.
+        If AppPath.EndsWith(Path.DirectorySeparatorChar) <> True Then
             AppPath = AppPath & "\"
         End If
 
@@ -139,7 +139,8 @@ Module Common
     Public Function ChangeSpecialFolderPath(ByVal sPath As String) As String
         Dim sWork As String
 
-        sWork = sPath
+        ' The disk root "/" of a tree path such as "/\tmp\site" is joined to its first folder.
+        sWork = Replace(sPath, "/\", "/")
 
         ' The display names are replaced wherever they occur in the path, not only at the start.
         sWork = Replace(sWork, FolderDeskTop, System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop))
@@ -244,7 +245,7 @@ Module Common
             sReport = sReport & Replace(sResult, ",", "，") & ","
             ' The project-name column is the name of the folder that directly contains the checked
             ' file.
-            sReport = sReport & Replace(System.IO.Path.GetFileName(System.IO.Path.GetDirectoryName(sFullPath)), ",", "，") & ","
+            sReport = sReport & Replace(System.IO.Path.GetFileName(System.IO.Path.GetDirectoryName(Replace(sFullPath, "\", System.IO.Path.DirectorySeparatorChar))), ",", "，") & ","
             sReport = sReport & Replace(Replace(sFullPath, ",", "，"), "\\", "\") ''' ”\\”を”\”に変換
 
             sw.WriteLine(sReport)

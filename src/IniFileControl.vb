@@ -27,22 +27,22 @@ Public Class IniFileControl
     '*****************************************************************
     Declare Function GetPrivateProfileString Lib "kernel32" _
       Alias "GetPrivateProfileStringA" _
-      (ByVal lpApplicationName As String, _
-       ByVal lpKeyName As String, _
-       ByVal lpDefault As String, _
+      (<MarshalAs(UnmanagedType.LPStr)> ByVal lpApplicationName As String, _
+       <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, _
+       <MarshalAs(UnmanagedType.LPStr)> ByVal lpDefault As String, _
        ByVal lpReturnedString As StringBuilder, _
        ByVal nSize As Integer, _
-       ByVal lpFileName As String) As Integer
+       <MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As Integer
 
     '*****************************************************************
     '**  Windows API宣言（WritePrivateProfileString）
     '*****************************************************************
     Declare Function WritePrivateProfileString Lib "kernel32" _
       Alias "WritePrivateProfileStringA" _
-      (ByVal lpApplicationName As String, _
-       ByVal lpKeyName As String, _
-       ByVal lpString As String, _
-       ByVal lpFileName As String) As Integer
+      (<MarshalAs(UnmanagedType.LPStr)> ByVal lpApplicationName As String, _
+       <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, _
+       <MarshalAs(UnmanagedType.LPStr)> ByVal lpString As String, _
+       <MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As Integer
 
     '****************************************************************
     '**  イニファイルのパスを取得する

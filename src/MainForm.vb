@@ -213,8 +213,9 @@ Public Class MainForm
                     'フルパス作成
                     sCheckFileName = sBasePath & strFName(iIdx)
                     ' Each file gets a fresh builder, so every strMsg slot holds its own path. One
-                    ' shared builder would leave every slot with the last path.
-                    strHash = New StringBuilder()
+                    ' shared builder would leave every slot with the last path. Its room holds
+                    ' the whole path, so the library gets it in one piece.
+                    strHash = New StringBuilder(sCheckFileName.Length)
                     'フルパスをセット
                     strHash.Append(sCheckFileName)
                     'StringBuilder を配列に格納
@@ -608,7 +609,7 @@ Public Class MainForm
             sParentFolder = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
         End If
         'フォルダの区切り文字を変換する。(IOクラスでパスとして認識しないための対処・・・)
-        sParentFolder = Replace(sParentFolder, "\\", "\")
+        sParentFolder = Replace(Replace(sParentFolder, "/", "\"), "\\", "\")
         '末尾の"\"を削除 配列処理用
         sParentFolder = IIf(sParentFolder.EndsWith("\"), sParentFolder.Substring(0, sParentFolder.Length - 1), sParentFolder)
         '対象フォルダを"\"区切りの文字列配列にする
@@ -737,6 +738,8 @@ Public Class MainForm
 
             'イメージリストのサイズを設定
             ImageListForImage.ImageSize = New System.Drawing.Size(l, h)
+            ' With its handle made, each Add copies the thumbnail, which is disposed right after.
+            ImageListForImage.Handle.ToInt64()
             'プログレスバーインスタンス生成
             clsProg = New Progress
 
@@ -755,7 +758,7 @@ Public Class MainForm
             ' 画像ファイル配列数分ループ（0～件数）
             For iLp = 0 To Imginfos.Length - 1
                 'ListViewItemのKeyを取得
-                sName = Replace(Replace(Imginfos(iLp), sParentFolder, ""), "\", "")
+                sName = Path.GetFileName(Imginfos(iLp))
                 'ListViewItemに追加
                 ListViewForImage.Items.Add(sName, sName, iLp)
             Next
@@ -783,7 +786,7 @@ Public Class MainForm
                 Catch ex As Exception
                     'サムネイルの描画でエラーが発生した場合
                     'Listから該当画像のListViewItemを除外する
-                    ListViewForImage.Items.RemoveByKey(Replace(Replace(sFile, sParentFolder, ""), "\", ""))
+                    ListViewForImage.Items.RemoveByKey(Path.GetFileName(sFile))
                     '後続の画像のインデックスを保つため空の画像を追加
                     Using blank As New Bitmap(l, h)
                         ' The blank keeps every later ImageList slot in step with the image index
@@ -836,7 +839,7 @@ Public Class MainForm
         Dim th As Integer = CInt(orig.Height * r)
 
         'サムネイルを描画するImageオブジェクトを作成
-        Dim dimg As New Bitmap(w, h, PixelFormat.Format64bppArgb)
+        Dim dimg As New Bitmap(w, h, PixelFormat.Format32bppArgb)
 
         'ImageオブジェクトのGraphicsオブジェクトを作成
         Dim g As Graphics = Graphics.FromImage(dimg)
@@ -916,8 +919,8 @@ Public Class MainForm
 
         For Each node1 In GetAllNodes(TreeViewForFolder.Nodes)
             ' Drive node text already ends in "\", so a child's FullPath reads like "C:\\Photos".
-            ' Collapsing "\\" lets it match the path DspFolder builds.
-            If sSearchPath.CompareTo(Replace(node1.FullPath, "\\", "\")) = 0 Then
+            ' Collapsing "\\" lets it match the path DspFolder builds, which has "/" as "\" too.
+            If sSearchPath.CompareTo(Replace(Replace(node1.FullPath, "/", "\"), "\\", "\")) = 0 Then
                 '一致した場合
                 TreeViewForFolder.SelectedNode = node1
                 Exit For
