@@ -388,8 +388,12 @@ Public Class MainForm
     Private Sub Menu_Help_Help_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Help_Help.Click
         'ヘルプがある場合
         If File.Exists(AppPath & "マニュアル.pdf") Then
-            'ヘルプを表示する
-            System.Diagnostics.Process.Start(AppPath & "マニュアル.pdf")
+            'ヘルプを表示する (Unix では関連付けを xdg-open に任せる)
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                System.Diagnostics.Process.Start("xdg-open", """" & AppPath & "マニュアル.pdf""")
+            Else
+                System.Diagnostics.Process.Start(AppPath & "マニュアル.pdf")
+            End If
         Else
             'ヘルプが無い場合、メッセージを表示して終了
             TELREDOR_MessageBox(1, "マニュアルファイルが見つかりません。再度セットアップを行ってください。", MsgBoxStyle.OkOnly)
