@@ -18,9 +18,9 @@ Friend Module Helpers
         If e IsNot Nothing Then Throw New Exception("handler failed", e)
     End Sub
 
-    ' A fresh folder of its own under /tmp (not hidden, so the tree lists it).
+    ' A fresh folder of its own under the tests' HOME (not hidden, so the tree lists it).
     Function NewFolder(ParamArray subFolders As String()) As String
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "wt" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "wt" & Guid.NewGuid().ToString("N").Substring(0, 8))
         Directory.CreateDirectory(folder)
         For Each name As String In subFolders
             Directory.CreateDirectory(Path.Combine(folder, name))

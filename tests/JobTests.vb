@@ -92,7 +92,8 @@ Public Class JobTests
 
         Dim rows As String() = File.ReadAllLines(Directory.GetFiles(cIni.LOG_FOLDER).Single())
         Assert.Equal(7, rows.Length)
-        Assert.Contains(rows, Function(r) r.EndsWith(",NT," & Path.GetFileName(site) & ",/tmp\" & Path.GetFileName(site) & "\none.jpg"))
+        ' The row holds the path as the tree gives it: "/home/wt1" is "/home\wt1".
+        Assert.Contains(rows, Function(r) r.EndsWith(",NT," & Path.GetFileName(site) & ",/" & site.Substring(1).Replace("/", "\") & "\none.jpg"))
 
         Dim summary As String = messages.Single()
         Assert.Contains("チェックファイル数　　　　　　　　：6 ファイル", summary)
