@@ -15,7 +15,7 @@ build:
 
 test: build
 	home=$$(mktemp -d) && cd $(TEST_OUT) && env -u XDG_CONFIG_HOME HOME=$$home MONO_IOMAP=all \
-		xvfb-run -a -s "-screen 0 1280x1024x24" mono $(XUNIT) WelbeMex.Tests.dll -noshadow
+		xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" mono $(XUNIT) WelbeMex.Tests.dll -noshadow
 
 run: build
 	cd $(OUT) && if [ -z "$$DISPLAY" ]; then export DISPLAY=:99; Xvfb :99 -screen 0 1280x1024x24 & sleep 1; fi; \
