@@ -6,7 +6,6 @@ XUNIT = $(shell dotnet nuget locals global-packages -l | sed -n 's/^global-packa
 NATIVE = libkernel32.so TELREDOR_CheckHash.dll KsPhotoCheck.dll
 
 build:
-	dotnet build src/WelbeMex.vbproj
 	dotnet build tests/WelbeMex.Tests.vbproj
 	gcc -shared -fPIC -o stubs/libkernel32.so stubs/kernel32.c
 	gcc -shared -fPIC -DRECORD='"TELREDOR"' -DFUNC=TELREDOR_CheckHashValue -o stubs/TELREDOR_CheckHash.dll stubs/checkhash.c

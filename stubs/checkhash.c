@@ -4,33 +4,9 @@
  * "RECORD:<hash>:<date>", <hash> the 8 hex digits of the 32-bit FNV-1a of the bytes from the
  * SOS marker to the end, <date> "YYYY:MM:DD HH:MM:SS" as in its Exif segment.
  * Returns 1 OK, 0 unreadable or not a JPEG, -1 hash differs, -2 date not in Exif, 9 no record. */
-#include <stdio.h>
-#include <stdlib.h>
-#include <string.h>
+#include "winfile.h"
 
 #define DATE_LEN 19
-
-static unsigned char *read_file(const char *path, long *n)
-{
-    char *p = strdup(path), *c;
-    unsigned char *s = NULL;
-    FILE *f;
-
-    for (c = p; *c; c++)
-        if (*c == '\\')
-            *c = '/';
-    f = fopen(p, "rb");
-    free(p);
-    if (!f)
-        return NULL;
-    fseek(f, 0, SEEK_END);
-    *n = ftell(f);
-    fseek(f, 0, SEEK_SET);
-    s = malloc(*n + 1);
-    *n = (long)fread(s, 1, *n, f);
-    fclose(f);
-    return s;
-}
 
 static int contains(const unsigned char *s, long n, const unsigned char *w, long wn)
 {
@@ -86,9 +62,11 @@ static int check(const unsigned char *s, long n)
 int FUNC(const char *path)
 {
     long n = 0;
-    unsigned char *s = read_file(path, &n);
+    char *p = unix_path(path);
+    unsigned char *s = (unsigned char *)read_file(p, &n);
     int r;
 
+    free(p);
     if (!s)
         return 0;
     r = check(s, n);

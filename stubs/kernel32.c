@@ -1,39 +1,7 @@
 /* Stand-in for Windows' kernel32 ini API under Mono (built as libkernel32.so): the two calls
  * that IniFileControl declares, reading and writing [section] key=value files. */
-#include <stdio.h>
-#include <stdlib.h>
-#include <string.h>
 #include <strings.h>
-
-/* The whole file, or NULL when it can't be read. */
-static char *read_file(const char *path)
-{
-    FILE *f = fopen(path, "rb");
-    long n;
-    char *s;
-
-    if (!f)
-        return NULL;
-    fseek(f, 0, SEEK_END);
-    n = ftell(f);
-    fseek(f, 0, SEEK_SET);
-    s = malloc(n + 1);
-    n = (long)fread(s, 1, n, f);
-    s[n] = 0;
-    fclose(f);
-    return s;
-}
-
-/* Windows paths arrive with backslashes. */
-static char *unix_path(const char *path)
-{
-    char *p = strdup(path), *c;
-
-    for (c = p; *c; c++)
-        if (*c == '\\')
-            *c = '/';
-    return p;
-}
+#include "winfile.h"
 
 /* Trims the line [*b, *e) in place. */
 static void trim(const char **b, const char **e)
@@ -84,7 +52,8 @@ static void find(const char *s, const char *sec, const char *key,
 int GetPrivateProfileStringA(const char *sec, const char *key, const char *def,
                              char *buf, int size, const char *file)
 {
-    char *path = unix_path(file), *s = read_file(path);
+    long len;
+    char *path = unix_path(file), *s = read_file(path, &len);
     const char *line, *line_end, *b = def ? def : "", *e;
     int n;
 
@@ -116,7 +85,8 @@ int GetPrivateProfileStringA(const char *sec, const char *key, const char *def,
 /* A NULL value deletes the key. */
 int WritePrivateProfileStringA(const char *sec, const char *key, const char *val, const char *file)
 {
-    char *path = unix_path(file), *s = read_file(path);
+    long len;
+    char *path = unix_path(file), *s = read_file(path, &len);
     const char *line = NULL, *line_end = NULL, *old = NULL;
     FILE *f;
 
