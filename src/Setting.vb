@@ -16,8 +16,7 @@ Public Class Setting
             CInt(oBaseForm.Location.X + (oBaseForm.Width - Me.Width) / 2), _
             CInt(oBaseForm.Location.Y + (oBaseForm.Height - Me.Height) / 2))
 
-        ' Modal; returns once Save or Cancel disposes the form, so a disposed instance cannot be
-        ' shown again and each call needs a new Setting.
+        ' Modal; returns once Save or Cancel closes the form, which the caller then disposes.
         Me.ShowDialog()
 
     End Sub
@@ -65,12 +64,12 @@ Public Class Setting
 
         TELREDOR_MessageBox(0, "設定を完了しました。", MsgBoxStyle.OkOnly)
 
-        Me.Dispose()
+        Me.Close()
 
     End Sub
 
     Private Sub BTNCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNCancel.Click
-        Me.Dispose()
+        Me.Close()
     End Sub
 
 End Class
