@@ -139,6 +139,40 @@ Public Class JobTests
         Assert.Equal({MESSAGE_GUIDE_001}, messages)
         Assert.Equal("/srv/photos", cIni.INIT_FOLDER)
         Assert.Equal("/srv/logs", cIni.LOG_FOLDER)
+        Assert.True(form.Enabled)
+
+        WithDialogs(Sub() form.Menu_Setting_Setting.PerformClick(),
+                    Sub(dialog)
+                        Dim setting As Setting = DirectCast(dialog, Setting)
+                        setting.TxtInitFolder.Text = "/srv/other"
+                        setting.BTNCancel.PerformClick()
+                    End Sub)
+
+        Assert.Equal("/srv/photos", cIni.INIT_FOLDER)
+        Assert.True(form.Enabled)
+        form.Hide()
+    End Sub
+
+    <Fact>
+    Public Sub Help_HandsTheManualNextToTheExeToTheOpener()
+        Dim form As MainForm = OpenMain(NewFolder())
+        AppPath = Path.GetDirectoryName(GetType(MainForm).Assembly.Location) & "/"
+        Dim bin As String = NewFolder(), record As String = Path.Combine(bin, "opened")
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "printf %s ""$1"" > '" & record & "'" & vbLf)
+        Process.Start("chmod", "+x " & bin & "/xdg-open").WaitForExit()
+        Dim oldPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & oldPath)
+        Try
+            form.Menu_Help_Help.PerformClick()
+            For i As Integer = 1 To 50
+                If File.Exists(record) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+        End Try
+
+        Assert.Equal(AppPath & "マニュアル.pdf", File.ReadAllText(record))
         form.Hide()
     End Sub
 
