@@ -54,20 +54,18 @@ int GetPrivateProfileStringA(const char *sec, const char *key, const char *def,
 {
     long len;
     char *path = unix_path(file), *s = read_file(path, &len);
-    const char *line, *line_end, *b = def ? def : "", *e;
+    const char *line, *line_end, *b = NULL, *e;
     int n;
 
-    e = b + strlen(b);
-    if (s) {
+    if (s)
         find(s, sec, key, &line, &line_end, &b);
-        if (b) {
-            e = strchr(b, '\n');
-            e = e ? e : b + strlen(b);
-            trim(&b, &e);
-        } else {
-            b = def ? def : "";
-            e = b + strlen(b);
-        }
+    if (b) {
+        e = strchr(b, '\n');
+        e = e ? e : b + strlen(b);
+        trim(&b, &e);
+    } else {
+        b = def ? def : "";
+        e = b + strlen(b);
     }
     n = (int)(e - b);
     if (size <= 0)
