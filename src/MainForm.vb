@@ -770,11 +770,11 @@ Public Class MainForm
             iCnt = 0
             For Each sFile In Imginfos
                 'ファイルオペンしてサムネイルを取得する
-                '読み込み専用で開く
-                fs = System.IO.File.OpenRead(sFile)
                 ' The image reads from fs, so the stream stays open until the thumbnail has been
-                ' added; Finally then disposes it.
+                ' added; Finally then disposes it. A file that cannot be opened gets a blank too.
                 Try
+                    '読み込み専用で開く
+                    fs = System.IO.File.OpenRead(sFile)
                     'ファイルからイメージを作成する
                     Using bmpOriginal As Image = Image.FromStream(fs, False, False)
 

@@ -23,16 +23,21 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Thumbnails_ListTheFoldersJpegsAndLeaveADamagedOneOut()
+    Public Sub Thumbnails_ListTheFoldersJpegsAndLeaveDamagedAndLockedOnesOut()
         Dim site As String = NewFolder()
         MakePhoto(Path.Combine(site, "a.jpg"))
         MakePhoto(Path.Combine(site, "b.jpg"), prefix:=Nothing)
         File.WriteAllText(Path.Combine(site, "broken.jpg"), "not a picture")
         File.WriteAllText(Path.Combine(site, "notes.txt"), "")
+        MakePhoto(Path.Combine(site, "locked.jpg"))
 
-        Dim form As MainForm = OpenMain(site)
+        Dim form As MainForm
+        Using lock As New FileStream(Path.Combine(site, "locked.jpg"), FileMode.Open, FileAccess.Read, FileShare.None)
+            form = OpenMain(site)
+        End Using
 
         Assert.Equal({"a.jpg", "b.jpg"}, form.ListViewForImage.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).OrderBy(Function(s) s))
+        Assert.True(form.ListViewForImage.Enabled)
         form.Hide()
     End Sub
 
