@@ -112,7 +112,7 @@ Public Class MainForm
         Dim ResultDir As DirectoryInfo
         Dim lCount, lOk, lNg, lErrImage, lErrDate, lOther, lRetTELREDOR As Integer ' 件数
         Dim iSelectCount As Integer
-        Dim clsProg As Progress
+        Dim clsProg As Progress = Nothing
         Dim sFolderPath As String
         Dim sBasePath As String
         Dim sTargetPath As String
@@ -345,6 +345,10 @@ Public Class MainForm
             TELREDOR_MessageBox(1, "指定したパスが長すぎます。", MsgBoxStyle.OkOnly)
         Catch ex As Exception
             TELREDOR_MessageBox(1, ex.ToString, MsgBoxStyle.OkOnly)
+        Finally
+            ' 例外で中断した時も画面を操作可能に戻し、プログレスバーを閉じる
+            EnableFormControl(True)
+            If clsProg IsNot Nothing Then clsProg.Dispose()
         End Try
         '例外処理の終了
 

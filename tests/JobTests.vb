@@ -124,6 +124,23 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Check_APhotoGoneBeforeItsMoveIsReportedAndTheWindowTakesInputAgain()
+        Dim site As String = NewFolder()
+        cIni.LOG_FOLDER = NewFolder()
+        MakePhoto(Path.Combine(site, "gone.jpg"))
+        Dim form As MainForm = OpenMain(site)
+        form.Menu_File_SelectAll.PerformClick()
+        File.Delete(Path.Combine(site, "gone.jpg"))
+
+        Dim messages As List(Of String) = WithDialogs(Sub() form.Menu_File_Check.PerformClick())
+
+        Assert.StartsWith("System.IO.FileNotFoundException", messages.Single())
+        Assert.True(form.MenuBar.Enabled)
+        Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(f) TypeOf f Is Progress)
+        form.Hide()
+    End Sub
+
+    <Fact>
     Public Sub Settings_ShowTheIniFoldersAndSaveTheEditedOnes()
         Dim start As String = NewFolder()
         Dim form As MainForm = OpenMain(start)
