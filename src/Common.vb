@@ -127,7 +127,7 @@ Module Common
                 enumMsgIcon = vbInformation
             Case MsgBoxType.ERROE_MESSAGE
                 sCaption = "エラー"
-                enumMsgIcon = vbQuestion
+                enumMsgIcon = vbCritical
         End Select
 
         ' For any type other than the two cases, the icon stays 0 and the caption stays empty.
@@ -210,7 +210,7 @@ Module Common
             ' folder already ends with one.
             sLogFile = IIf(cIni.LOG_FOLDER = "", System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), cIni.LOG_FOLDER) & IIf(Right(cIni.LOG_FOLDER, 1) <> "\", "\", "") & LOG_FILE_NAME
             fatr = FolderAttribute(cIni.LOG_FOLDER)
-            ' Once an access error has been shown, every later call returns at once without
+            ' Once an error has been shown, every later call returns at once without
             ' writing. Only SetLogFileName resets this, so the user sees the message once per log
             ' file.
             If iLogOutFirstError = 0 Then
@@ -259,6 +259,11 @@ Module Common
                 iLogOutFirstError = 1
             End If
         Catch ex As Exception
+            ' 書き込めなかったことを一度だけ知らせる
+            If iLogOutFirstError = 0 Then
+                TELREDOR_MessageBox(MsgBoxType.ERROE_MESSAGE, ex.Message, vbOKOnly)
+                iLogOutFirstError = 1
+            End If
         End Try
 
     End Sub

@@ -277,6 +277,8 @@ Public Class MainForm
                     SystemLog(strResult(iIdx), sCheckFileName)
                     'チェック中断の場合ループを終了
                     If CHECK_PROGRESS = False Then
+                        ' このファイルはチェック済みなので移動の対象に含める
+                        iIdx = iIdx + 1
                         Exit For
                     End If
                 Next
@@ -850,11 +852,12 @@ Public Class MainForm
         Dim dimg As New Bitmap(w, h, PixelFormat.Format32bppArgb)
 
         'ImageオブジェクトのGraphicsオブジェクトを作成
-        Dim g As Graphics = Graphics.FromImage(dimg)
+        Using g As Graphics = Graphics.FromImage(dimg), _
+            thumb As Image = orig.GetThumbnailImage(tw, th, AddressOf dummy, System.IntPtr.Zero)
 
-        'サムネイルを描画する
-        g.DrawImage(orig.GetThumbnailImage(tw, th, AddressOf dummy, System.IntPtr.Zero), _
-            (w - tw) \ 2, (h - th) \ 2, tw, th)
+            'サムネイルを描画する
+            g.DrawImage(thumb, (w - tw) \ 2, (h - th) \ 2, tw, th)
+        End Using
 
         ' DspImage disposes the returned bitmap through Using.
         Return dimg
