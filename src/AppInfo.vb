@@ -4,8 +4,8 @@ Imports System.Collections.ObjectModel
 Public Class AppInfo
     Private APP_TITLE = "デジタル工事写真の信憑性確認"
     Private TOOL_TITLE = "チェックツール"
-    Private CUSTOMER_CAMPANY = "TELREDOR"
-    Private VERSION_MEJAR = 1
+    Private CUSTOMER_COMPANY = "TELREDOR"
+    Private VERSION_MAJOR = 1
     Private VERSION_MINOR = 11
     Private ReadOnly ApplicationFiles As ReadOnlyCollection(Of String) = Array.AsReadOnly(New String() {"WelbeMex.exe", "TELREDOR_CheckHash.dll", "msvcr100.dll"})
 
@@ -13,7 +13,7 @@ Public Class AppInfo
         Get
             ' The minor number is padded to two digits, so minors 11 and 5 show as "Ver. 1.11"
             ' and "Ver. 1.05". The major number is not padded.
-            Return "(" & CUSTOMER_CAMPANY & ")" & TOOL_TITLE & " Ver. " & Format(VERSION_MEJAR, "#0") & "." & Format(VERSION_MINOR, "00")
+            Return "(" & CUSTOMER_COMPANY & ")" & TOOL_TITLE & " Ver. " & Format(VERSION_MAJOR, "#0") & "." & Format(VERSION_MINOR, "00")
         End Get
     End Property
 

@@ -272,7 +272,7 @@ Public Class MainForm
                     lCount = lCount + 1
 
                     'プログレスバーレポート作成
-                    clsProg.ReportPregress(iIdx + 1)
+                    clsProg.ReportProgress(iIdx + 1)
                     'ログ出力（チェック結果： OK/NG＝ファイル名）
                     SystemLog(strResult(iIdx), sCheckFileName)
                     'チェック中断の場合ループを終了
@@ -326,7 +326,7 @@ Public Class MainForm
                     End If
 
                     'プログレスバーレポート作成
-                    clsProg.ReportPregress(iIdx)
+                    clsProg.ReportProgress(iIdx)
                 Next
                 '画面表示制御
                 EnableFormControl(True)
@@ -790,7 +790,7 @@ Public Class MainForm
                             'ImageListに追加
                             ImageListForImage.Images.Add(thImage)
                             iCnt = iCnt + 1
-                            clsProg.ReportPregress(iCnt)
+                            clsProg.ReportProgress(iCnt)
                         End Using
                     End Using
                 Catch ex As Exception
@@ -805,7 +805,7 @@ Public Class MainForm
                     End Using
                     iCnt = iCnt + 1
                     'プログレスバーレポート表示
-                    clsProg.ReportPregress(iCnt)
+                    clsProg.ReportProgress(iCnt)
                 Finally
                     ' The stream is disposed on every pass, including when the thumbnail fails.
                     If fs IsNot Nothing Then fs.Dispose()

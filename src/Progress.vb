@@ -41,7 +41,7 @@ Public Class Progress
 
         ' プログレスバーの設定
         Me.PGS.Minimum = 0
-        ' ReportPregress values must stay within 0 to iMaxValue, or setting Value throws.
+        ' ReportProgress values must stay within 0 to iMaxValue, or setting Value throws.
         Me.PGS.Maximum = iMaxValue
         Me.PGS.Style = ProgressBarStyle.Continuous
 
@@ -54,7 +54,7 @@ Public Class Progress
 
     End Sub
 
-    Public Sub ReportPregress(ByVal iValue As Integer)
+    Public Sub ReportProgress(ByVal iValue As Integer)
 
         Me.messageLabel.Text = CStr(Format(iValue, "#,##0")) & "/" & CStr(Format(iMax, "#,##0"))
         Me.PGS.Value = iValue
