@@ -117,15 +117,15 @@ Public Class MainForm
         Dim sBasePath As String
         Dim sTargetPath As String
         Dim sOutPutFolder As String
-        Dim sTerret1 As String
+        Dim sResultFolder As String
         Dim sMsg As String
         Dim strHash As StringBuilder
         Dim strFName() As String
         Dim strResult() As String
-        Dim strMsg() As StringBuilder
+        Dim strPath() As StringBuilder
         Dim itm As ListViewItem
         Dim sCheckFileName As String
-        Dim iTelredorKey As Integer
+        Dim iTelredorResult As Integer
 
         '例外処理の開始
         Try
@@ -142,7 +142,7 @@ Public Class MainForm
             sBasePath = ""
             strHash = New StringBuilder()
             sTargetPath = ""
-            sTerret1 = ""
+            sResultFolder = ""
             sMsg = ""
             ResultDir = Nothing
             OkDirInfo = Nothing
@@ -168,22 +168,22 @@ Public Class MainForm
             sBasePath = Replace(sTargetPath, "\\", "\") & IIf(sTargetPath.EndsWith("\"), "", "\")
 
             '格納するチェックフォルダ名を生成（タイムスタンプ付きフォルダ）
-            sTerret1 = "\HashCheck_" & Format(Now, "yyyyMMddHHmmss")
+            sResultFolder = "\HashCheck_" & Format(Now, "yyyyMMddHHmmss")
 
             'チェック結果を格納するフォルダを生成
             'チェック対象フォルダ配下にタイムスタンプ付き「HASHCheck_YYYYMMDDHHMMSS」を生成
-            ResultDir = Directory.CreateDirectory(sTargetPath & sTerret1)
+            ResultDir = Directory.CreateDirectory(sTargetPath & sResultFolder)
             'チェック結果用フォルダの配下にOK,NGフォルダを生成
             'チェック結果　OK：HashCheck_YYYYMMDDHHMMSS(\OK)
-            OkDirInfo = Directory.CreateDirectory(sTargetPath & sTerret1 & "\OK")
+            OkDirInfo = Directory.CreateDirectory(sTargetPath & sResultFolder & "\OK")
             'チェック結果　NG：HashCheck_YYYYMMDDHHMMSS(\NG)
-            ErrorDirInfo = Directory.CreateDirectory(sTargetPath & sTerret1 & "\NG")
+            ErrorDirInfo = Directory.CreateDirectory(sTargetPath & sResultFolder & "\NG")
             'チェック結果(NG)　画像エラー/撮影日時エラー用格納フォルダ：HashCheck_YYYYMMDDHHMMSS(\NG\画像、\NG\撮影日時)
-            ErrorImageDir = Directory.CreateDirectory(sTargetPath & sTerret1 & "\NG\画像")
+            ErrorImageDir = Directory.CreateDirectory(sTargetPath & sResultFolder & "\NG\画像")
             ' All result folders exist before any check, even if none receives a file.
             ' CreateDirectory returns a folder that already exists, so two runs in the same second
             ' share one set.
-            ErrorDateDir = Directory.CreateDirectory(sTargetPath & sTerret1 & "\NG\撮影日時")
+            ErrorDateDir = Directory.CreateDirectory(sTargetPath & sResultFolder & "\NG\撮影日時")
 
             'ログファイル名をセット
             SetLogFileName(TreeViewForFolder.SelectedNode.Text)
@@ -202,7 +202,7 @@ Public Class MainForm
                 Dim iIdx As Integer = 0
                 ' These are three parallel arrays with the same index: path, file name and result.
                 ' A result starts as "NT" and stays so for codes outside 1, 0, -1, -2.
-                ReDim strMsg(ListViewForImage.SelectedItems.Count - 1)
+                ReDim strPath(ListViewForImage.SelectedItems.Count - 1)
                 ReDim strResult(ListViewForImage.SelectedItems.Count - 1)
                 ReDim strFName(ListViewForImage.SelectedItems.Count - 1)
 
@@ -212,26 +212,26 @@ Public Class MainForm
                     strFName(iIdx) = itm.Text
                     'フルパス作成
                     sCheckFileName = sBasePath & strFName(iIdx)
-                    ' Each file gets a fresh builder, so every strMsg slot holds its own path. One
+                    ' Each file gets a fresh builder, so every strPath slot holds its own path. One
                     ' shared builder would leave every slot with the last path. Its room holds
                     ' the whole path, so the library gets it in one piece.
                     strHash = New StringBuilder(sCheckFileName.Length)
                     'フルパスをセット
                     strHash.Append(sCheckFileName)
                     'StringBuilder を配列に格納
-                    strMsg(iIdx) = strHash
+                    strPath(iIdx) = strHash
                     '結果配列を初期化
                     strResult(iIdx) = "NT"
                     iIdx = iIdx + 1
                 Next
 
                 'ファイル数分ループ
-                For iIdx = 0 To strMsg.Length - 1
+                For iIdx = 0 To strPath.Length - 1
                     'StringBuilder を String へ変換
-                    sCheckFileName = strMsg(iIdx).ToString()
+                    sCheckFileName = strPath(iIdx).ToString()
 
                     'JACICダウンロードファイルをチェック
-                    lRetTELREDOR = TELREDOR_CheckHashValue(strMsg(iIdx))
+                    lRetTELREDOR = TELREDOR_CheckHashValue(strPath(iIdx))
 
                     '戻り値が 1=OK 0=NG -1=画像が違う -2=撮影日時が違う 以外の時、KSファイルのチェックを行う
                     If ((lRetTELREDOR <> 1) And (lRetTELREDOR <> 0) And (lRetTELREDOR <> -1) And (lRetTELREDOR <> -2)) Then
@@ -239,11 +239,11 @@ Public Class MainForm
                         ' TELREDOR code is kept. Any code still outside the four is counted in
                         ' lOther.
                         Try
-                            iTelredorKey = lRetTELREDOR
+                            iTelredorResult = lRetTELREDOR
                             'KSアップロードファイルをチェック
-                            lRetTELREDOR = KS_CheckHashValue(strMsg(iIdx))
+                            lRetTELREDOR = KS_CheckHashValue(strPath(iIdx))
                         Catch ex As Exception
-                            lRetTELREDOR = iTelredorKey
+                            lRetTELREDOR = iTelredorResult
                         End Try
                     End If
 
@@ -292,7 +292,7 @@ Public Class MainForm
                     'チェック結果OKのフラグをリセット
                     bRetVal = False
                     'チェック対象を取得
-                    sCheckFileName = strMsg(iIdx).ToString()
+                    sCheckFileName = strPath(iIdx).ToString()
 
                     '判定結果に応じてFoloder名をセット
                     If strResult(iIdx) = "OK" Then
@@ -482,7 +482,7 @@ Public Class MainForm
     '   戻値　：無し
     '   備考　：
     '==========================================================================================
-    Private Sub ListView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ListViewForImage.KeyDown
+    Private Sub ListViewForImage_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ListViewForImage.KeyDown
         If e.KeyCode = Keys.A AndAlso e.Control Then
             'すべて選択
             List2Select(True)
@@ -716,7 +716,7 @@ Public Class MainForm
         Dim iCnt As Integer
         Dim clsProg As Progress
         Dim sFile As String
-        Dim l, h As Integer
+        Dim w, h As Integer
         Dim sName As String
         Dim fs As FileStream = Nothing
 
@@ -743,11 +743,11 @@ Public Class MainForm
             End If
 
             'サムネイル画像の幅・高さ
-            l = 150
+            w = 150
             h = 170
 
             'イメージリストのサイズを設定
-            ImageListForImage.ImageSize = New System.Drawing.Size(l, h)
+            ImageListForImage.ImageSize = New System.Drawing.Size(w, h)
             ' With its handle made, each Add copies the thumbnail, which is disposed right after.
             ImageListForImage.Handle.ToInt64()
             'プログレスバーインスタンス生成
@@ -785,7 +785,7 @@ Public Class MainForm
                     Using bmpOriginal As Image = Image.FromStream(fs, False, False)
 
                         'サムネイルを作成 幅w 高さhの縮小画像を作る
-                        Using thImage As Image = CreateThumbnail1(bmpOriginal, l, h)
+                        Using thImage As Image = CreateThumbnail(bmpOriginal, w, h)
 
                             'ImageListに追加
                             ImageListForImage.Images.Add(thImage)
@@ -798,7 +798,7 @@ Public Class MainForm
                     'Listから該当画像のListViewItemを除外する
                     ListViewForImage.Items.RemoveByKey(Path.GetFileName(sFile))
                     '後続の画像のインデックスを保つため空の画像を追加
-                    Using blank As New Bitmap(l, h)
+                    Using blank As New Bitmap(w, h)
                         ' The blank keeps every later ImageList slot in step with the image index
                         ' its item was given.
                         ImageListForImage.Images.Add(blank)
@@ -833,7 +833,7 @@ Public Class MainForm
     ' 機能説明:指定されたイメージから指定されたサイズのサムネイルイメージを作成する
     ' 備考    :なし
     '==========================================================================================
-    Public Shared Function CreateThumbnail1(ByVal orig As Image, ByVal w As Integer, ByVal h As Integer) As Image
+    Public Shared Function CreateThumbnail(ByVal orig As Image, ByVal w As Integer, ByVal h As Integer) As Image
 
         '縮小比率を求める
         Dim rw As Double = w / orig.Width

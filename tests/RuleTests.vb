@@ -67,7 +67,7 @@ Public Class RuleTests
     Public Sub Thumbnail_KeepsTheAspectRatioCentredInItsBox()
         Using photo As New Bitmap(400, 300), g As Graphics = Graphics.FromImage(photo)
             g.Clear(Color.Red)
-            Using thumb As Bitmap = DirectCast(MainForm.CreateThumbnail1(photo, 150, 170), Bitmap)
+            Using thumb As Bitmap = DirectCast(MainForm.CreateThumbnail(photo, 150, 170), Bitmap)
                 Assert.Equal(New Size(150, 170), thumb.Size)
                 ' 150x112 drawn at (0, 29): empty above and below, red within.
                 Assert.Equal(0, thumb.GetPixel(75, 27).A)
