@@ -157,7 +157,7 @@ Public Class MainForm
             'チェック対象が選択されていない場合に終了
             If iSelectCount = 0 Then
                 ' This returns before any result folder is created.
-                TELREDOR_MessageBox(0, "チェック対象の画像を選択してください。", MsgBoxStyle.OkOnly)
+                TELREDOR_MessageBox(MsgBoxType.GUIDE_MESSAGE, MESSAGE_GUIDE_002, MsgBoxStyle.OkOnly)
                 Exit Sub
             End If
 
@@ -221,7 +221,7 @@ Public Class MainForm
                     'StringBuilder を配列に格納
                     strPath(iIdx) = strHash
                     '結果配列を初期化
-                    strResult(iIdx) = "NT"
+                    strResult(iIdx) = CHECK_RESULT_NT
                     iIdx = iIdx + 1
                 Next
 
@@ -234,7 +234,7 @@ Public Class MainForm
                     lRetTELREDOR = TELREDOR_CheckHashValue(strPath(iIdx))
 
                     '戻り値が 1=OK 0=NG -1=画像が違う -2=撮影日時が違う 以外の時、KSファイルのチェックを行う
-                    If ((lRetTELREDOR <> 1) And (lRetTELREDOR <> 0) And (lRetTELREDOR <> -1) And (lRetTELREDOR <> -2)) Then
+                    If ((lRetTELREDOR <> CheckReturn.JC_OK) And (lRetTELREDOR <> CheckReturn.JC_NG) And (lRetTELREDOR <> CheckReturn.JC_NG_IMAGE) And (lRetTELREDOR <> CheckReturn.JC_NG_DATE)) Then
                         ' Only codes outside 1, 0, -1, -2 reach the KS check. If it throws, the
                         ' TELREDOR code is kept. Any code still outside the four is counted in
                         ' lOther.
@@ -249,21 +249,21 @@ Public Class MainForm
 
                     'チェック結果に応じて集計
                     Select Case lRetTELREDOR
-                        Case 1
+                        Case CheckReturn.JC_OK
                             '結果文字列を更新：OK
-                            strResult(iIdx) = "OK"
+                            strResult(iIdx) = CHECK_RESULT_OK
                             lOk = lOk + 1
-                        Case 0
+                        Case CheckReturn.JC_NG
                             '結果文字列を更新：NG
-                            strResult(iIdx) = "NG"
+                            strResult(iIdx) = CHECK_RESULT_NG
                             lNg = lNg + 1
-                        Case -1
+                        Case CheckReturn.JC_NG_IMAGE
                             '結果文字列を更新：NG(画像が違う)
-                            strResult(iIdx) = "NG(IMAGE)"
+                            strResult(iIdx) = CHECK_RESULT_NG_IMAGE
                             lErrImage = lErrImage + 1
-                        Case -2
+                        Case CheckReturn.JC_NG_DATE
                             '結果文字列を更新：NG(撮影日時が違う)
-                            strResult(iIdx) = "NG(DATE)"
+                            strResult(iIdx) = CHECK_RESULT_NG_DATE
                             lErrDate = lErrDate + 1
                         Case Else
                             lOther = lOther + 1
@@ -295,22 +295,22 @@ Public Class MainForm
                     sCheckFileName = strPath(iIdx).ToString()
 
                     '判定結果に応じてFoloder名をセット
-                    If strResult(iIdx) = "OK" Then
+                    If strResult(iIdx) = CHECK_RESULT_OK Then
                         bRetVal = True
                         'チェック結果:OK
                         sFolderPath = OkDirInfo.FullName & "\" & strFName(iIdx)
 
-                    ElseIf strResult(iIdx) = "NG" Then
+                    ElseIf strResult(iIdx) = CHECK_RESULT_NG Then
                         bRetVal = True
                         'チェック結果:NG
                         sFolderPath = ErrorDirInfo.FullName & "\" & strFName(iIdx)
 
-                    ElseIf strResult(iIdx) = "NG(IMAGE)" Then
+                    ElseIf strResult(iIdx) = CHECK_RESULT_NG_IMAGE Then
                         bRetVal = True
                         'チェック結果:NG（画像が違う）
                         sFolderPath = ErrorImageDir.FullName & "\" & strFName(iIdx)
 
-                    ElseIf strResult(iIdx) = "NG(DATE)" Then
+                    ElseIf strResult(iIdx) = CHECK_RESULT_NG_DATE Then
                         bRetVal = True
                         'チェック結果:NG（撮影日時が違う）
                         sFolderPath = ErrorDateDir.FullName & "\" & strFName(iIdx)
@@ -338,15 +338,15 @@ Public Class MainForm
             '結果メッセージ用関数からメッセージの文字列を取得
             sMsg = GetResultMessage(iSelectCount, lOk, lNg, lErrImage, lErrDate, lOther)
             ' The summary is given the selection count, not lCount.
-            TELREDOR_MessageBox(0, sMsg, MsgBoxStyle.OkOnly)
+            TELREDOR_MessageBox(MsgBoxType.GUIDE_MESSAGE, sMsg, MsgBoxStyle.OkOnly)
 
         Catch ex As UnauthorizedAccessException
             ' Any exception ends the whole run, and files not yet moved stay where they were.
-            TELREDOR_MessageBox(1, "チェック先フォルダへのアクセスが拒否されました。", MsgBoxStyle.OkOnly)
+            TELREDOR_MessageBox(MsgBoxType.ERROE_MESSAGE, MESSAGE_ERROR_001, MsgBoxStyle.OkOnly)
         Catch ex As PathTooLongException
-            TELREDOR_MessageBox(1, "指定したパスが長すぎます。", MsgBoxStyle.OkOnly)
+            TELREDOR_MessageBox(MsgBoxType.ERROE_MESSAGE, MESSAGE_ERROR_004, MsgBoxStyle.OkOnly)
         Catch ex As Exception
-            TELREDOR_MessageBox(1, ex.ToString, MsgBoxStyle.OkOnly)
+            TELREDOR_MessageBox(MsgBoxType.ERROE_MESSAGE, ex.ToString, MsgBoxStyle.OkOnly)
         Finally
             ' 例外で中断した時も画面を操作可能に戻し、プログレスバーを閉じる
             EnableFormControl(True)
@@ -393,16 +393,16 @@ Public Class MainForm
     '==========================================================================================
     Private Sub Menu_Help_Help_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Help_Help.Click
         'ヘルプがある場合
-        If File.Exists(AppPath & "マニュアル.pdf") Then
+        If File.Exists(AppPath & PDF_FILENAME) Then
             'ヘルプを表示する (Unix では関連付けを xdg-open に任せる)
             If Environment.OSVersion.Platform = PlatformID.Unix Then
-                System.Diagnostics.Process.Start("xdg-open", """" & AppPath & "マニュアル.pdf""")
+                System.Diagnostics.Process.Start("xdg-open", """" & AppPath & PDF_FILENAME & """")
             Else
-                System.Diagnostics.Process.Start(AppPath & "マニュアル.pdf")
+                System.Diagnostics.Process.Start(AppPath & PDF_FILENAME)
             End If
         Else
             'ヘルプが無い場合、メッセージを表示して終了
-            TELREDOR_MessageBox(1, "マニュアルファイルが見つかりません。再度セットアップを行ってください。", MsgBoxStyle.OkOnly)
+            TELREDOR_MessageBox(MsgBoxType.ERROE_MESSAGE, MESSAGE_ERROR_002, MsgBoxStyle.OkOnly)
         End If
     End Sub
 
@@ -507,13 +507,13 @@ Public Class MainForm
         vDrives = Environment.GetLogicalDrives()
 
         'マイドキュメントを追加
-        MyTreeNode = New TreeNode("マイドキュメント", 5, 5)
+        MyTreeNode = New TreeNode(FolderMyDocument, ItemImage.MyDocument, ItemImage.MyDocument)
         TreeViewForFolder.Nodes.Add(MyTreeNode)
         ' The "dummy" child makes the expand arrow show; ViewAdd clears it on first expand.
         MyTreeNode.Nodes.Add("dummy")
 
         'デスクトップを追加
-        MyTreeNode = New System.Windows.Forms.TreeNode("デスクトップ", 6, 6)
+        MyTreeNode = New System.Windows.Forms.TreeNode(FolderDeskTop, ItemImage.DeskTop, ItemImage.DeskTop)
         TreeViewForFolder.Nodes.Add(MyTreeNode)
         MyTreeNode.Nodes.Add("dummy")
 
@@ -536,23 +536,23 @@ Public Class MainForm
 
                 Case 2 ' 取り外し可能 (フロッピードライブなど)
                     ' All drive kinds share image 1.
-                    MyTreeNode = New TreeNode(vDrive, 1, 1)
+                    MyTreeNode = New TreeNode(vDrive, ItemImage.HardDiskDrive, ItemImage.HardDiskDrive)
                     Exit Select
 
                 Case 3 ' 固定 (ハードディスクなど)
-                    MyTreeNode = New TreeNode(vDrive, 1, 1)
+                    MyTreeNode = New TreeNode(vDrive, ItemImage.HardDiskDrive, ItemImage.HardDiskDrive)
                     Exit Select
 
                 Case 4 ' ネットワーク
-                    MyTreeNode = New TreeNode(vDrive, 1, 1)
+                    MyTreeNode = New TreeNode(vDrive, ItemImage.HardDiskDrive, ItemImage.HardDiskDrive)
                     Exit Select
 
                 Case 5 ' CD-ROM
-                    MyTreeNode = New TreeNode(vDrive, 1, 1)
+                    MyTreeNode = New TreeNode(vDrive, ItemImage.HardDiskDrive, ItemImage.HardDiskDrive)
                     Exit Select
 
                 Case 6 ' RAMディスク
-                    MyTreeNode = New TreeNode(vDrive, 1, 1)
+                    MyTreeNode = New TreeNode(vDrive, ItemImage.HardDiskDrive, ItemImage.HardDiskDrive)
                     Exit Select
 
             End Select
@@ -673,7 +673,7 @@ Public Class MainForm
             DirInfo = New DirectoryInfo(FolderName)
             '  子ディレクトリの個数だけ処理を行う
             For Each dirlist In DirInfo.GetDirectories
-                MyTreeNode = New TreeNode(dirlist.Name, 4, 4)
+                MyTreeNode = New TreeNode(dirlist.Name, ItemImage.Folder, ItemImage.Folder)
                 ParentNode.Nodes.Add(MyTreeNode)
             Next
 
@@ -821,7 +821,7 @@ Public Class MainForm
             TreeViewForFolder.Focus()
 
         Catch ex As UnauthorizedAccessException
-            TELREDOR_MessageBox(1, "フォルダへのアクセスが拒否されました。", MsgBoxStyle.OkOnly)
+            TELREDOR_MessageBox(MsgBoxType.ERROE_MESSAGE, MESSAGE_ERROR_005, MsgBoxStyle.OkOnly)
 
         Catch ex As Exception
         End Try
@@ -893,7 +893,7 @@ Public Class MainForm
                 ' Only folders with FolderAttribute 0 are listed. Each gets a "dummy" child when
                 ' it has subfolders.
                 If FolderAttribute(dirlist.FullName) = 0 Then
-                    MyTreeNode = New TreeNode(dirlist.Name, 4, 4)
+                    MyTreeNode = New TreeNode(dirlist.Name, ItemImage.Folder, ItemImage.Folder)
                     node.Nodes.Add(MyTreeNode)
                     Try
                         If Directory.Exists(dirlist.FullName) AndAlso Directory.GetDirectories(dirlist.FullName).Length > 0 Then

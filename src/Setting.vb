@@ -62,7 +62,7 @@ Public Class Setting
         cIni.INIT_FOLDER = Trim(Me.TxtInitFolder.Text)
         cIni.LOG_FOLDER = Trim(Me.TxtLogFolder.Text)
 
-        TELREDOR_MessageBox(0, "設定を完了しました。", MsgBoxStyle.OkOnly)
+        TELREDOR_MessageBox(MsgBoxType.GUIDE_MESSAGE, MESSAGE_GUIDE_001, MsgBoxStyle.OkOnly)
 
         Me.Close()
 
