@@ -182,10 +182,8 @@ Module Common
         ' ログファイル名に使用するパス
         '   チェック対象パスの最後の要素に年月日時秒+".csv"をつける
         Dim sPathArray() As String
-        Dim ipath As String
 
-        ipath = sPath
-        sPathArray = ipath.Split("\"c)
+        sPathArray = sPath.Split("\"c)
 
         ' For example, "C:\Photos\SiteA" gives "SiteA_HashCheck_" plus a 14-digit timestamp and
         ' ".csv". A path ending in "\" leaves the last element empty, so the name then starts with
@@ -225,7 +223,7 @@ Module Common
 
             ' The header is written only when the file does not exist yet. Later calls append rows
             ' under it.
-            bMakeHead = IIf(File.Exists(sLogFile) = False, True, False)
+            bMakeHead = Not File.Exists(sLogFile)
 
             ' The file is opened for appending in the system ANSI code page, then closed after
             ' each row.

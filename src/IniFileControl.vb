@@ -49,17 +49,11 @@ Public Class IniFileControl
     '****************************************************************
     Public ReadOnly Property FILE_ID()
         Get
-            Dim txt As String = ""
-            Dim strFile As String = ""
-
             ' Every access creates the folder if it is missing, so reads create it too. The
             ' file itself is created only by a write.
-            txt = ConfirmIniFilePath()
             ' IniFileID starts with a backslash, so plain concatenation gives a valid file
             ' path.
-            strFile = txt & IniFileID
-
-            Return strFile
+            Return ConfirmIniFilePath() & IniFileID
         End Get
     End Property
 

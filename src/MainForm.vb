@@ -467,12 +467,8 @@ Public Class MainForm
     '  備考　：
     '==========================================================================================
     Private Sub TVFolder_BeforeExpand(sender As System.Object, e As System.Windows.Forms.TreeViewCancelEventArgs) Handles TreeViewForFolder.BeforeExpand
-        '  TreeNode をセット
-        Dim Node As TreeNode
-        '  TreeNode を オブジェクトから変換
-        Node = e.Node
         ' 表示先のパスを強制的に変換してから、表示を更新する。
-        ViewAdd(Node)
+        ViewAdd(e.Node)
     End Sub
 
     '==========================================================================================
@@ -711,7 +707,6 @@ Public Class MainForm
         ' This loads the folder's *.jpg files as 150x170 thumbnails. UnauthorizedAccessException
         ' is reported; other errors end the load silently.
         Dim sParentFolder As String
-        Dim sImageFolder As String
         Dim iLp As Integer
         Dim iCnt As Integer
         Dim clsProg As Progress
@@ -734,9 +729,8 @@ Public Class MainForm
             sParentFolder = ChangeSpecialFolderPath(sParentFolder)
             'フォルダの区切り文字を変換する。(IOクラスでパスとして認識しないための対処・・・)
             sParentFolder = Replace(sParentFolder, "\\", "\")
-            sImageFolder = sParentFolder
             'ディレクトリ内の画像ファイルを取得
-            Imginfos = Directory.GetFiles(sImageFolder, "*.jpg")
+            Imginfos = Directory.GetFiles(sParentFolder, "*.jpg")
             '画像ファイルが存在しない場合は終わり
             If IsNothing(Imginfos) = True Or Imginfos.Length = 0 Then
                 Exit Sub
@@ -917,7 +911,6 @@ Public Class MainForm
     '   備考　：
     '==========================================================================================
     Private Sub SelectNodeFocus(ByVal sPath As String, ByVal iidx As Integer)
-        Dim sSearchPath As String = sPath
         Dim node1 As TreeNode
 
         ' This is set before selecting, because assigning SelectedNode raises AfterSelect, which
@@ -931,7 +924,7 @@ Public Class MainForm
         For Each node1 In GetAllNodes(TreeViewForFolder.Nodes)
             ' Drive node text already ends in "\", so a child's FullPath reads like "C:\\Photos".
             ' Collapsing "\\" lets it match the path DspFolder builds, which has "/" as "\" too.
-            If sSearchPath.CompareTo(Replace(Replace(node1.FullPath, "/", "\"), "\\", "\")) = 0 Then
+            If sPath.CompareTo(Replace(Replace(node1.FullPath, "/", "\"), "\\", "\")) = 0 Then
                 '一致した場合
                 TreeViewForFolder.SelectedNode = node1
                 Exit For

@@ -47,7 +47,7 @@ Public Class Progress
 
         ' 表示文言
         Me.LBL_Text.Text = sTitle
-        Me.messageLabel.Text = CStr(Format(Me.PGS.Minimum, "#,##0")) & "/" & CStr(Format(iMax, "#,##0"))
+        Me.messageLabel.Text = Format(Me.PGS.Minimum, "#,##0") & "/" & Format(iMax, "#,##0")
 
         ' プロセスバー表示
         Me.Show()
@@ -56,7 +56,7 @@ Public Class Progress
 
     Public Sub ReportProgress(ByVal iValue As Integer)
 
-        Me.messageLabel.Text = CStr(Format(iValue, "#,##0")) & "/" & CStr(Format(iMax, "#,##0"))
+        Me.messageLabel.Text = Format(iValue, "#,##0") & "/" & Format(iMax, "#,##0")
         Me.PGS.Value = iValue
         Me.messageLabel.Refresh()
         ' Lets Cancel and Esc reach their handlers during the caller's loop; they only clear
