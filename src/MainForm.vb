@@ -113,7 +113,7 @@ Public Class MainForm
         Dim lCount, lOk, lNg, lErrImage, lErrDate, lOther, lRetTELREDOR As Integer ' 件数
         Dim iSelectCount As Integer
         Dim clsProg As Progress = Nothing
-        Dim sFolderPath As String
+        Dim sMovePath As String
         Dim sBasePath As String
         Dim sTargetPath As String
         Dim sOutPutFolder As String
@@ -137,7 +137,7 @@ Public Class MainForm
             lErrDate = 0
             lOther = 0
             iSelectCount = 0
-            sFolderPath = ""
+            sMovePath = ""
             bRetVal = False
             sBasePath = ""
             strHash = New StringBuilder()
@@ -298,22 +298,22 @@ Public Class MainForm
                     If strResult(iIdx) = CHECK_RESULT_OK Then
                         bRetVal = True
                         'チェック結果:OK
-                        sFolderPath = OkDirInfo.FullName & "\" & strFName(iIdx)
+                        sMovePath = OkDirInfo.FullName & "\" & strFName(iIdx)
 
                     ElseIf strResult(iIdx) = CHECK_RESULT_NG Then
                         bRetVal = True
                         'チェック結果:NG
-                        sFolderPath = ErrorDirInfo.FullName & "\" & strFName(iIdx)
+                        sMovePath = ErrorDirInfo.FullName & "\" & strFName(iIdx)
 
                     ElseIf strResult(iIdx) = CHECK_RESULT_NG_IMAGE Then
                         bRetVal = True
                         'チェック結果:NG（画像が違う）
-                        sFolderPath = ErrorImageDir.FullName & "\" & strFName(iIdx)
+                        sMovePath = ErrorImageDir.FullName & "\" & strFName(iIdx)
 
                     ElseIf strResult(iIdx) = CHECK_RESULT_NG_DATE Then
                         bRetVal = True
                         'チェック結果:NG（撮影日時が違う）
-                        sFolderPath = ErrorDateDir.FullName & "\" & strFName(iIdx)
+                        sMovePath = ErrorDateDir.FullName & "\" & strFName(iIdx)
 
                     End If
 
@@ -321,7 +321,7 @@ Public Class MainForm
                     ' checked folder.
                     If bRetVal = True Then
                         'チェック対象ファイルを判定結果に応じた格納先へ移動
-                        My.Computer.FileSystem.MoveFile(sCheckFileName, sFolderPath, _
+                        My.Computer.FileSystem.MoveFile(sCheckFileName, sMovePath, _
                             Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs)
                     End If
 
