@@ -67,8 +67,6 @@ Module Common
 
     ' メイン起動処理
     Sub main()
-        Dim frmMain As New MainForm
-
         ' The defaults are filled in before the form starts, so it never sees an empty start
         ' folder or log folder.
         If Trim(cIni.INIT_FOLDER) = "" Then
